@@ -46,7 +46,7 @@ Public Class Form1
             vtt(i1).m3u8_modifydate = CDate("1970/01/01 09:00:00")
             vtt(i1).movie_start_utime = 0
             vtt(i1).last_utime = 0
-            vtt(i1).comment_delay = 0
+            vtt(i1).comment_delay = Val(TextBoxCdelay.Text)
             ' The row arrays get maxlines+1 entries, sized from the value in effect now.
             ' F_window_set runs first, so a saved TextBoxCmaxline value has already reached
             ' maxlines through its TextChanged handler. Later edits to that box do not resize

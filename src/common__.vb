@@ -104,6 +104,7 @@ Module 共通変数
     ''' Kept negative. set_parameter turns any positive value into its negative.
     ''' </summary>
     Public past_comment As Integer = -10
+    Public nicojk_url As String = "http://jk.nicovideo.jp"       'ニコニコ実況のアドレス（NicojHLS.iniのnicojk_urlで変更）
     ''' <summary>
     ''' set_parameter never leaves this list empty.
     ''' </summary>

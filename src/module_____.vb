@@ -1,4 +1,38 @@
 Module 初期設定
+    ''' <summary>
+    ''' 起動時の初期化 / プログラムのフォルダにあるNicojHLS.iniを読み込む
+    ''' </summary>
+    Sub multi_init()
+        F_set_ppath4program()
+        set_parameter()
+    End Sub
+
+    ''' <summary>
+    ''' プログラムのフォルダにあるch_sid.txt（1行1サービス：jkid,nid,sid,地域,事業者名）からch_listを作る
+    ''' </summary>
+    Sub ch_sid_load()
+        Dim i As Integer = 0
+        Dim line1() As String
+        Dim ch_line() As String = file2line("ch_sid.txt", "UTF-8")
+        If ch_line Is Nothing Then
+            log1write("【警告】ch_sid.txtが見つかりません")
+            Exit Sub
+        End If
+        ReDim ch_list(ch_line.Length - 1)
+        For Each s As String In ch_line
+            line1 = s.Split(",")
+            If line1.Length = 5 Then
+                ch_list(i).jkid = Val(line1(0))
+                ch_list(i).nid = Val(line1(1))
+                ch_list(i).sid = Val(line1(2))
+                ch_list(i).chiiki = Trim(line1(3))
+                ch_list(i).jigyousha = Trim(line1(4))
+                i += 1
+            End If
+        Next
+        ReDim Preserve ch_list(i - 1)
+    End Sub
+
     Sub set_parameter()
         Dim s As String = ""
         Dim retu As Integer = 0
@@ -84,6 +118,7 @@ Module 初期設定
                             i += 1
                         Case "past_comment" : past_comment = -Val(sp1(1).ToString) : i += 1
                         Case "icon_blink" : icon_blink = Val(sp1(1).ToString) : i += 1
+                        Case "nicojk_url" : nicojk_url = sp1(1).ToString : i += 1
                     End Select
                 End If
             Next

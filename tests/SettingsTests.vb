@@ -2,7 +2,8 @@ Public Class SettingsTests
     <Fact>
     Public Sub ValuesSetOnTheFormComeBackOnTheNextStart()
         Dim tv As TvServerStub.TvServer = Nothing
-        Dim f As Form1 = ShowForm(TempFolder(), tv)
+        Dim f As Form1 = ShowForm(TempFolder(), tv, "TextBoxCdelay=9")
+        Assert.Equal(9, vtt(5).comment_delay)
         f.TextBoxChowlogn.Text = "7"
         f.ComboBoxAlign.Text = "start"
         f.Close()

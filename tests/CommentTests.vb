@@ -1,0 +1,84 @@
+Public Class CommentTests
+    Private Shared Function Chat(ByVal text As String, Optional ByVal mail As String = "", Optional ByVal date1 As String = "1700000000") As String
+        Return "<chat thread=""1"" no=""1"" vpos=""0"" date=""" & date1 & """ mail=""" & mail & """ user_id=""u"">" & text & "</chat>"
+    End Function
+
+    Private Shared Function Texts() As String()
+        If vtt(0).nico_comments Is Nothing Then Return New String() {}
+        Return vtt(0).nico_comments.Select(Function(c) c.txt).ToArray()
+    End Function
+
+    ''' <summary>Slot 3 taken for stream 0, as Timer1_Tick takes it, and the form's thread context.</summary>
+    Private Sub NewSlot()
+        ReDim ns(ns_volume), vtt(30)
+        vtt(0).warning_message = ""
+        maxcharlength = 28
+        ns(3).on1 = 1
+        SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+    End Sub
+
+    <Fact>
+    Public Sub PastCommentsThenNewOnesReachTheStream()
+        Dim port As Integer = FreePort()
+        Dim cs As New CommentServerStub.CommentServer(port)
+        cs.Start()
+        For Each s As String In {"jk4 一", "jk4 二", "jk4 red 三", "jk1 別"}
+            cs.Post(s)
+        Next
+        NewSlot()
+        nicojk_url = "http://127.0.0.1:" & port
+        past_comment = -2
+        Get_NicoJ_entry("jk4", "jk4", 400000, 2140000000, "", "", 3, 0)
+        Assert.True(PumpUntil(Function() Texts().Length = 2))
+        cs.Post("jk4 四")
+        Assert.True(PumpUntil(Function() Texts().Length = 3))
+        Assert.Equal(New String() {"二", "三", "四"}, Texts())
+        Assert.Equal("red", vtt(0).nico_comments(1).colorstr)
+        ns(3).ns.Close()
+        cs.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub EndedConnectionFreesTheSlot()
+        Dim port As Integer = FreePort()
+        Dim cs As New CommentServerStub.CommentServer(port)
+        cs.Start()
+        NewSlot()
+        nicojk_url = "http://127.0.0.1:" & port
+        Get_NicoJ_entry("jk4", "jk4", 400000, 2140000000, "", "", 3, 0)
+        Assert.True(PumpUntil(Function() ns(3).ns IsNot Nothing))
+        ns(3).ns.Close()
+        Assert.True(PumpUntil(Function() ns(3).on1 = 0))
+        cs.Stop()
+
+        ns(3).on1 = 1                                               'no comment server
+        logtext1 = ""
+        Get_NicoJ_entry("jk4", "jk4", 400000, 2140000000, "", "", 3, 0)
+        Assert.True(PumpUntil(Function() ns(3).on1 = 0))
+        Assert.Contains("num=0 jk4のコメント取得が終了しました", logtext1)
+    End Sub
+
+    <Fact>
+    Public Sub CallbackDropsEmptyLongAndUndatedComments()
+        NewSlot()
+        NicoComment_Callback(0, Join({Chat(""), Chat(StrDup(29, "長")), Chat("日付なし", , ""), Chat(StrDup(28, "丁")), "<thread />"}, vbCrLf))
+        Assert.Equal(New String() {StrDup(28, "丁")}, Texts())
+        Assert.Equal(1, vtt(0).nico_comments_count)
+    End Sub
+
+    <Fact>
+    Public Sub MailGivesItsLastColourWord()
+        NewSlot()
+        NicoComment_Callback(0, Chat("a", "shita red big blue2") & vbCrLf & Chat("b", "184 ue"))
+        Assert.Equal("blue2", vtt(0).nico_comments(0).colorstr)
+        Assert.Equal("", vtt(0).nico_comments(1).colorstr)
+    End Sub
+
+    <Fact>
+    Public Sub PendingWarningReplacesTheBatch()
+        NewSlot()
+        vtt(0).warning_message = "【コメントサーバーに接続していません】"
+        NicoComment_Callback(0, Chat("x") & vbCrLf & Chat("y"))
+        Assert.Equal(New String() {"【コメントサーバーに接続していません】"}, Texts())
+    End Sub
+End Class

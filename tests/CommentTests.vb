@@ -17,16 +17,21 @@ Public Class CommentTests
         SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
     End Sub
 
-    <Fact>
-    Public Sub PastCommentsThenNewOnesReachTheStream()
+    ''' <summary>A new slot and a comment server on this machine that already holds the given comments.</summary>
+    Private Function NewServer(ByVal ParamArray comments() As String) As CommentServerStub.CommentServer
         Dim port As Integer = FreePort()
-        Dim cs As New CommentServerStub.CommentServer(port)
-        cs.Start()
-        For Each s As String In {"jk4 一", "jk4 二", "jk4 red 三", "jk1 別"}
-            cs.Post(s)
+        NewServer = New CommentServerStub.CommentServer(port)
+        NewServer.Start()
+        For Each s As String In comments
+            NewServer.Post(s)
         Next
         NewSlot()
         nicojk_url = "http://127.0.0.1:" & port
+    End Function
+
+    <Fact>
+    Public Sub PastCommentsThenNewOnesReachTheStream()
+        Dim cs As CommentServerStub.CommentServer = NewServer("jk4 一", "jk4 二", "jk4 red 三", "jk1 別")
         past_comment = -2
         Get_NicoJ_entry("jk4", "jk4", 400000, 2140000000, "", "", 3, 0)
         Assert.True(PumpUntil(Function() Texts().Length = 2))
@@ -40,11 +45,7 @@ Public Class CommentTests
 
     <Fact>
     Public Sub EndedConnectionFreesTheSlot()
-        Dim port As Integer = FreePort()
-        Dim cs As New CommentServerStub.CommentServer(port)
-        cs.Start()
-        NewSlot()
-        nicojk_url = "http://127.0.0.1:" & port
+        Dim cs As CommentServerStub.CommentServer = NewServer()
         Get_NicoJ_entry("jk4", "jk4", 400000, 2140000000, "", "", 3, 0)
         Assert.True(PumpUntil(Function() ns(3).ns IsNot Nothing))
         ns(3).ns.Close()

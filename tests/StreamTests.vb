@@ -55,12 +55,17 @@ Public Class StreamTests
         Assert.Contains("mystream0.m3u8", ReadFile("mystream_s0.m3u8"))
         Assert.Contains("subtitleSegment0-0.vtt", ReadFile("vtt/0/subPlaylist0.m3u8"))
         Assert.Contains("jk4", f.Label1.Text)
+        Assert.Contains("jk4", f.NotifyIcon1.Text)
+        Assert.Contains("num=0 jk4のコメント取得を開始しました", logtext1)
         cs.Post("jk1 ほかのチャンネル")
         cs.Post("jk4 テスト")
         Dim segments As Func(Of String) = Function() String.Concat(Directory.GetFiles(Path.Combine(folder, "vtt", "0")).Select(Function(p) File.ReadAllText(p)))
         Assert.True(PumpUntil(Function() segments().Contains("テスト")))
         Assert.DoesNotContain("ほかの", segments())
+        Dim closing As DateTime = DateTime.Now
         f.Close()
+        Assert.True((DateTime.Now - closing).TotalSeconds < 5)     'the connection ends without the full wait
+        Assert.Equal(0, ns(vtt(0).nsid).on1)
         tv.Stop()
         cs.Stop()
     End Sub

@@ -1,5 +1,5 @@
 Module モジュール_TVRV
-    Public M_TVRV_URL As String = "http://127.0.0.1:40003/"      'TvRemoteViewerのアドレス TextBoxServerIPから作られる
+    Public M_TVRV_URL As String = ""                             'TvRemoteViewerのアドレス TextBoxServerIPから作られる
     Public M_username As String = ""
     Public M_password As String = ""
     Public S_server_status_str As String = ""                    'WI_GET_TVRV_STATUSの結果

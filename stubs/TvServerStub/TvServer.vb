@@ -34,9 +34,9 @@ Public Class TvServer
         Dim w() As String = line.Trim().Split(New Char() {" "c}, 4, StringSplitOptions.RemoveEmptyEntries)
         SyncLock streams
             If w.Length = 4 AndAlso w(0) = "start" Then
-                streams(CInt(w(1))) = New String() {w(2), w(3)}
+                streams(CInt(Val(w(1)))) = New String() {w(2), w(3)}
             ElseIf w.Length = 2 AndAlso w(0) = "stop" Then
-                streams.Remove(CInt(w(1)))
+                streams.Remove(CInt(Val(w(1))))
             Else
                 Console.WriteLine("start N SID NAME | stop N")
             End If

@@ -1,8 +1,4 @@
 Public Class CommentTests
-    Private Shared Function Chat(ByVal text As String, Optional ByVal mail As String = "", Optional ByVal date1 As String = "1700000000") As String
-        Return "<chat thread=""1"" no=""1"" vpos=""0"" date=""" & date1 & """ mail=""" & mail & """ user_id=""u"">" & text & "</chat>"
-    End Function
-
     Private Shared Function Texts() As String()
         If vtt(0).nico_comments Is Nothing Then Return New String() {}
         Return vtt(0).nico_comments.Select(Function(c) c.txt).ToArray()

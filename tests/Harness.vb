@@ -14,6 +14,12 @@ Module Harness
         Directory.CreateDirectory(TempFolder)
     End Function
 
+    ''' <summary>A comment as the message server sends it, dated one second ago unless date1 is given.</summary>
+    Function Chat(ByVal text As String, Optional ByVal mail As String = "", Optional ByVal date1 As String = Nothing) As String
+        If date1 Is Nothing Then date1 = time2unix(Now) - 32400 - 1
+        Return "<chat thread=""1"" no=""1"" vpos=""0"" date=""" & date1 & """ mail=""" & mail & """ user_id=""u"">" & text & "</chat>"
+    End Function
+
     ''' <summary>Pumps this thread's messages until done() holds or the seconds pass.</summary>
     Function PumpUntil(ByVal done As Func(Of Boolean), Optional ByVal seconds As Integer = 20) As Boolean
         Dim limit As DateTime = DateTime.Now.AddSeconds(seconds)

@@ -6,10 +6,6 @@ Public Class StreamTests
         Return If(File.Exists(p), File.ReadAllText(p), "")
     End Function
 
-    Private Shared Function Chat(ByVal text As String, Optional ByVal ago As Integer = 1, Optional ByVal mail As String = "") As String
-        Return "<chat thread=""1"" no=""1"" vpos=""0"" date=""" & (time2unix(Now) - 32400 - ago) & """ mail=""" & mail & """ user_id=""u"">" & text & "</chat>"
-    End Function
-
     ''' <summary>
     ''' Stream 0 live in a new folder, set up as check_HLS_stream leaves it, elapsed seconds after its
     ''' start, with the form's default subtitle settings and no delay.
@@ -101,7 +97,7 @@ Public Class StreamTests
     Public Sub DelayedCommentWaitsItsSeconds()
         LiveStream(1)
         vtt(0).comment_delay = 3
-        NicoComment_Callback(0, Chat("遅延", 0))
+        NicoComment_Callback(0, Chat("遅延", , time2unix(Now) - 32400))
         check_HLS_stream()
         Assert.DoesNotContain("遅延", ReadFile("vtt/0/subtitleSegment0-0.vtt"))
         Assert.Equal(1, vtt(0).nico_comments_count)
@@ -138,7 +134,7 @@ Public Class StreamTests
     Public Sub TimeTestPrefixesTheCommentsTime()
         LiveStream(1)
         TimeTest = 1
-        Dim c As String = Chat("時刻", 30)
+        Dim c As String = Chat("時刻", , time2unix(Now) - 32400 - 30)
         NicoComment_Callback(0, c)
         Dim t As Date = unix2time(vtt(0).nico_comments(0).utime + 32400)
         check_HLS_stream()

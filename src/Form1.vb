@@ -213,6 +213,7 @@ Public Class Form1
                     logtext1 = logtext1.Substring(0, 50000)
 
                 End If
+                TextBox1.SelectionLength = 0
                 TextBox1.Text = logtext1
                 TextBox1.Refresh()
                 logtext1_temp = logtext1

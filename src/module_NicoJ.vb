@@ -1,7 +1,7 @@
 Module モジュール_ニコニコ実況
     ''' <summary>
-    ''' jk_channelのコメント取得を別スレッドで始める。届いたコメントは呼び出したスレッド（フォーム）で
-    ''' NicoComment_Callback(num, ...)に渡し、接続が終わったらns(nsid).on1を0にする
+    ''' jk_channelのコメント取得を別スレッドで始める。届いたコメントとログは呼び出したスレッド（フォーム）で
+    ''' NicoComment_Callback(num, ...)とlog1writeに渡し、接続が終わったらns(nsid).on1を0にする
     ''' </summary>
     Sub Get_NicoJ_entry(ByVal title As String, ByVal jk_channel As String, ByVal startt As Integer, ByVal endt As Integer, ByVal option1 As String, ByVal option2 As String, ByVal nsid As Integer, ByVal num As Integer)
         Dim ctx As System.Threading.SynchronizationContext = System.Threading.SynchronizationContext.Current
@@ -46,9 +46,9 @@ Module モジュール_ニコニコ実況
                 End If
                 n = stream.Read(buf, 0, buf.Length)
             End While
-            log1write("num=" & num & " " & jk_channel & "のコメントサーバーとの接続が終了しました")
+            ctx.Post(Sub(o) log1write("num=" & num & " " & jk_channel & "のコメントサーバーとの接続が終了しました"), Nothing)
         Catch ex As Exception
-            log1write("num=" & num & " " & jk_channel & "のコメント取得が終了しました。" & ex.Message)
+            ctx.Post(Sub(o) log1write("num=" & num & " " & jk_channel & "のコメント取得が終了しました。" & ex.Message), Nothing)
         End Try
         ns(nsid).on1 = 0
     End Sub

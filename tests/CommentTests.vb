@@ -52,7 +52,7 @@ Public Class CommentTests
         logtext1 = ""
         Get_NicoJ_entry("jk4", "jk4", 400000, 2140000000, "", "", 3, 0)
         Assert.True(PumpUntil(Function() ns(3).on1 = 0))
-        Assert.Contains("num=0 jk4のコメント取得が終了しました", logtext1)
+        Assert.True(PumpUntil(Function() logtext1.Contains("num=0 jk4のコメント取得が終了しました")))
     End Sub
 
     <Fact>

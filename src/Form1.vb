@@ -171,6 +171,7 @@ Public Class Form1
                     ' once, not every second.
                     If vtt(i1).firsttime = 0 Then
                         vtt(i1).firsttime = 1
+                        vtt(i1).nsid = -1                              '取得したスロットが無い
 
                         jk_ch = vtt(i1).jk
                         If vtt(i1).sid > 0 And vtt(i1).jk_num > 0 Then
@@ -192,13 +193,15 @@ Public Class Form1
                 Else
                     If vtt(i1).firsttime = 1 Then
                         vtt(i1).firsttime = 9
-                        ns(vtt(i1).nsid).on1 = 0
-                        ns(vtt(i1).nsid).endt = 400000
-                        Try
-                            ns(vtt(i1).nsid).ns.Close()
+                        If vtt(i1).nsid >= 0 Then                      '自分のスロットだけを閉じる
+                            ns(vtt(i1).nsid).on1 = 0
+                            ns(vtt(i1).nsid).endt = 400000
+                            Try
+                                ns(vtt(i1).nsid).ns.Close()
 
-                        Catch ex As Exception
-                        End Try
+                            Catch ex As Exception
+                            End Try
+                        End If
                         log1write("num=" & i1 & " " & vtt(i1).jk & "のコメント取得を終了しました")
                         delete_vttstreamnum(i1)
                     End If

@@ -189,10 +189,10 @@ Module モジュール_VTT
                                 End If
                             End If
                         Next
-                        ' This returns from the whole sub, not just this stream, so higher stream
-                        ' numbers are skipped on this call.
+                        ' Only this stream is skipped; higher stream numbers are still checked.
                         If vtt(num).jk_num <= 0 Then
-                            Exit Sub
+                            num += 1
+                            Continue Do
                         End If
 
                         vtt(num).started = 1
@@ -242,7 +242,7 @@ Module モジュール_VTT
                             vttstr2 = vttstr2 & "WEBVTT" & vbCrLf
                             ' This maps cue time 0 to MPEG-TS time 0, so the cue times below are
                             ' plain seconds since movie_start_utime.
-                            vttstr2 = vttstr2 & "X-TIMESTAMP-MAP=MPEGTS:0, LOCAL:00:00:00:00.000" & vbCrLf
+                            vttstr2 = vttstr2 & "X-TIMESTAMP-MAP=MPEGTS:0, LOCAL:00:00:00.000" & vbCrLf
                             vttstr2 = vttstr2 & vbCrLf
                             vttstr2Changed = 1
                             vtt(num).vtt_next += 1
@@ -349,7 +349,7 @@ Module モジュール_VTT
                         Next
                         If row_max >= 0 Then
                             ' Each cue lasts one second. For example, 65 elapsed seconds gives
-                            ' "0:01:05.000 --> 0:01:06.000".
+                            ' "00:01:05.000 --> 00:01:06.000".
                             vttstr2 = vttstr2 & soutai_utime_to_jifunbyou(movietime_sec) & " --> " & soutai_utime_to_jifunbyou(movietime_sec + 1)
                             ' "無指定", "---" or an empty value omits the cue setting.
                             If vtt_line <> "無指定" And vtt_line <> "---" And vtt_line.Length > 0 Then
@@ -375,7 +375,7 @@ Module モジュール_VTT
                                     If vtt(num).row_lines(j) > 0 Then
                                         vttstr2 = vttstr2 & lang_str & vtt(num).row_text(j) & lang_str_end & vbCrLf
                                     Else
-                                        vttstr2 = vttstr2 & lang_str & vtt(num).row_text(j) & lang_str_end & vbCrLf
+                                        vttstr2 = vttstr2 & lang_str & "　" & lang_str_end & vbCrLf
                                     End If
                                 Next
                             Else
@@ -384,7 +384,7 @@ Module モジュール_VTT
                                     If vtt(num).row_lines(j) > 0 Then
                                         vttstr2 = vttstr2 & lang_str & vtt(num).row_text(j) & lang_str_end & vbCrLf
                                     Else
-                                        vttstr2 = vttstr2 & lang_str & vtt(num).row_text(j) & lang_str_end & vbCrLf
+                                        vttstr2 = vttstr2 & lang_str & "　" & lang_str_end & vbCrLf
                                     End If
                                 Next
                             End If
@@ -547,8 +547,7 @@ Module モジュール_VTT
     End Sub
 
     ''' <summary>
-    ''' Formats elapsed seconds as H:MM:SS.000 with unpadded hours. For example, 3725 gives
-    ''' "1:02:05.000".
+    ''' Formats elapsed seconds as HH:MM:SS.000. For example, 3725 gives "01:02:05.000".
     ''' </summary>
     Private Function soutai_utime_to_jifunbyou(ByVal utime_s As Integer) As String
         Dim ans As String = ""
@@ -557,7 +556,7 @@ Module モジュール_VTT
         Dim n As Integer = Int((utime_s - h * 60 * 60) / 60)
         Dim s As Integer = utime_s Mod 60
 
-        ans = h.ToString & ":" & n.ToString.PadLeft(2, "0") & ":" & s.ToString.PadLeft(2, "0")
+        ans = h.ToString.PadLeft(2, "0") & ":" & n.ToString.PadLeft(2, "0") & ":" & s.ToString.PadLeft(2, "0")
         ans = ans & ".000"
 
         Return ans

@@ -113,7 +113,7 @@ Module ライブラリ
         Dim s As String = ""
         x = Len(strdat)                                        'strdatの文字数をカウント
         If startpos > 0 Then                                   'startpos>0だったら開始位置を返還
-            strdat = Mid(strdat, startpos, x - startpos)       '開始位置が変わった文字列を作成
+            strdat = Mid(strdat, startpos, x - startpos + 1)   '開始位置が変わった文字列を作成
         End If
         x = Len(strdat)                                        '新しいstrdatの文字数をカウント
         p = InStr(strdat, findstr, CompareMethod.Binary)       '引数 findstr の文字列を探す
@@ -167,11 +167,14 @@ Module ライブラリ
                 ResResponseUri = end_res.ResponseUri.ToString  '得られたデータが来たUrl
                 ResStatusCodeNumber = end_res.StatusCode       'HTTPステータスコードを取得する
                 ResStatusDescription = end_res.StatusDescription '「NOT FOUNT」等、HTTPステータスコードの説明を入れる
+                end_res.Close()                                'エラーの応答も閉じる
             Else
                 ResResponseUri = ""
                 ResStatusCodeNumber = 0
                 ResStatusDescription = ex.Message.ToString
             End If
+        Finally
+            If res IsNot Nothing Then res.Close()              '読み込みに失敗しても応答を閉じる
         End Try
         If ResStatusCodeNumber = 200 Then                      '応答が正常なら、取得したHTMLを返す
             result = results
@@ -234,9 +237,9 @@ Module ライブラリ
         Dim results As Integer = 0
         Dim index As Integer = 0
         index = html.IndexOf(s)
-        While index > 0
+        While index >= 0
             results += 1
-            index = html.IndexOf(s, index + 2)
+            index = html.IndexOf(s, index + s.Length)
         End While
         Return results
     End Function

@@ -82,15 +82,44 @@ Public Class StreamTests
     End Sub
 
     <Fact>
+    Public Sub OtherStreamsGoOnBesideAnUnknownOrSlotlessOne()
+        Dim tv As TvServerStub.TvServer = Nothing, cs As CommentServerStub.CommentServer = Nothing
+        Dim f As Form1 = StartStream(tv, cs, "TextBoxCdelay=0", "TextBoxCm3u8idle=2")
+        tv.Command("start 0 9999 不明")                            'a service with no comment channel
+        tv.Command("start 1 1040 日本テレビ")
+        Assert.True(PumpUntil(Function() ReadFile("vtt/1/subtitleSegment1-0.vtt").Contains("前のコメント")))
+        tv.Command("start 2 1040 日本テレビ")                      'the same service gets no slot of its own
+        Assert.True(PumpUntil(Function() vtt(2).firsttime = 1))
+        tv.Command("stop 2")
+        Assert.True(PumpUntil(Function() logtext1.Contains("num=2 jk4のコメント取得を終了しました")))
+        Assert.Equal(1, ns(vtt(1).nsid).on1)
+        f.Close()
+        tv.Stop()
+        cs.Stop()
+    End Sub
+
+    <Fact>
     Public Sub CommentsJoinARowWhileTheyFitElseOpenANewOne()
         LiveStream(1)
         vtt_align = "start"
         NicoComment_Callback(0, Chat(StrDup(15, "あ")) & vbCrLf & Chat(StrDup(9, "い")) & vbCrLf & Chat(StrDup(10, "う")))
         check_HLS_stream()
-        Assert.Equal("0:00:01.000 --> 0:00:02.000 line:0% align:start position:100%" & vbCrLf &
+        Assert.Equal("00:00:01.000 --> 00:00:02.000 line:0% align:start position:100%" & vbCrLf &
                      "<lang ja>" & StrDup(15, "あ") & "　　　" & StrDup(9, "い") & "</lang>" & vbCrLf &
                      "<lang ja>" & StrDup(10, "う") & "</lang>" & vbCrLf & vbCrLf, ReadFile("vtt/0/subtitleSegment0-0.vtt"))
         Assert.Equal(0, vtt(0).nico_comments_count)
+    End Sub
+
+    <Fact>
+    Public Sub ExpiredRowKeepsItsPlaceBlank()
+        LiveStream(1)
+        NicoComment_Callback(0, Chat(StrDup(15, "あ")))
+        check_HLS_stream()
+        NicoComment_Callback(0, Chat(StrDup(15, "い")))
+        For k As Integer = 1 To howlongtime                         'row 0 runs out, row 1 has a second left
+            check_HLS_stream()
+        Next
+        Assert.EndsWith("position:100%" & vbCrLf & "<lang ja>　</lang>" & vbCrLf & "<lang ja>" & StrDup(15, "い") & "</lang>" & vbCrLf & vbCrLf, ReadFile("vtt/0/subtitleSegment0-0.vtt"))
     End Sub
 
     <Fact>
@@ -104,7 +133,7 @@ Public Class StreamTests
         vtt(0).movie_start_utime -= 3                              'three seconds later
         vtt(0).nico_comments(0).utime -= 3
         check_HLS_stream()
-        Assert.Contains("0:00:04.000 --> 0:00:05.000", ReadFile("vtt/0/subtitleSegment0-0.vtt"))
+        Assert.Contains("00:00:04.000 --> 00:00:05.000", ReadFile("vtt/0/subtitleSegment0-0.vtt"))
         Assert.Contains("遅延", ReadFile("vtt/0/subtitleSegment0-0.vtt"))
     End Sub
 
@@ -117,7 +146,7 @@ Public Class StreamTests
         vtt(0).movie_start_utime -= 1
         check_HLS_stream()
         Assert.Equal(2, vtt(0).vtt_next)
-        Assert.StartsWith("WEBVTT" & vbCrLf, ReadFile("vtt/0/subtitleSegment0-1.vtt"))
+        Assert.StartsWith("WEBVTT" & vbCrLf & "X-TIMESTAMP-MAP=MPEGTS:0, LOCAL:00:00:00.000" & vbCrLf, ReadFile("vtt/0/subtitleSegment0-1.vtt"))
         Assert.EndsWith("#EXTINF:5" & vbCrLf & "subtitleSegment0-1.vtt" & vbCrLf, ReadFile("vtt/0/subPlaylist0.m3u8"))
     End Sub
 
@@ -127,7 +156,7 @@ Public Class StreamTests
         vtt_line = "無指定" : vtt_align = "---" : vtt_position = "無指定" : vtt_lang = "無指定"
         NicoComment_Callback(0, Chat("設定なし"))
         check_HLS_stream()
-        Assert.Equal("0:00:01.000 --> 0:00:02.000" & vbCrLf & "設定なし" & vbCrLf & vbCrLf, ReadFile("vtt/0/subtitleSegment0-0.vtt"))
+        Assert.Equal("00:00:01.000 --> 00:00:02.000" & vbCrLf & "設定なし" & vbCrLf & vbCrLf, ReadFile("vtt/0/subtitleSegment0-0.vtt"))
     End Sub
 
     <Fact>

@@ -587,7 +587,7 @@ Public Class Form1
     Private Sub TextBoxServerIP_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxServerIP.TextChanged
         ' Only the port comes from the box; the host is always the loopback address. Example:
         ' 40003.
-        Dim s_url As String = "http://127.0.0.1:" & Trim(TextBoxServerIP.Text.ToString()) & "/"
+        Dim s_url As String = "http://127.0.0.1:" & Trim(TextBoxServerIP.Text) & "/"
         M_TVRV_URL = s_url
 
     End Sub
@@ -705,12 +705,12 @@ Public Class Form1
     End Sub
 
     Private Sub TextBoxServerUsername_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxServerUsername.TextChanged
-        M_username = TextBoxServerUsername.Text.ToString()
+        M_username = TextBoxServerUsername.Text
 
     End Sub
 
     Private Sub TextBoxServerPassword_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxServerPassword.TextChanged
-        M_password = TextBoxServerPassword.Text.ToString()
+        M_password = TextBoxServerPassword.Text
     End Sub
     Private Function F_get_folder(ByVal s As String) As Object
         Dim s1 As Object
@@ -735,13 +735,13 @@ Public Class Form1
         Dim i1 As Integer
         For i1 = 0 To vtt.Length - 1
             ' Applies to every vtt entry at once; zero and negative values are accepted.
-            vtt(i1).comment_delay = Val(TextBoxCdelay.Text.ToString())
+            vtt(i1).comment_delay = Val(TextBoxCdelay.Text)
         Next
     End Sub
 
     Private Sub TextBoxChowlogn_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxChowlogn.TextChanged
         Dim i1 As Integer
-        i1 = Val(TextBoxChowlogn.Text.ToString())
+        i1 = Val(TextBoxChowlogn.Text)
         ' Zero, negative or non-numeric input keeps the previous value and only logs a warning.
         ' Val reads leading digits, so "12a" gives 12.
         If i1 > 0 Then
@@ -753,12 +753,12 @@ Public Class Form1
     End Sub
 
     Private Sub ComboBoxCueshita_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBoxCueshita.SelectedIndexChanged
-        vtt_line = Trim(ComboBoxCueshita.Text.ToString())
+        vtt_line = Trim(ComboBoxCueshita.Text)
     End Sub
 
     Private Sub TextBoxCmaxline_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxCmaxline.TextChanged
         Dim i1 As Integer
-        i1 = Val(TextBoxCmaxline.Text.ToString())
+        i1 = Val(TextBoxCmaxline.Text)
         If i1 > 0 Then
             ' The row arrays are sized from maxlines only in Form1_Shown; a change made here later
             ' does not resize them.
@@ -772,7 +772,7 @@ Public Class Form1
     Private Sub TextBoxC1row_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxC1row.TextChanged
         Dim i1 As Integer
 
-        i1 = Val(TextBoxC1row.Text.ToString())
+        i1 = Val(TextBoxC1row.Text)
         If i1 > 0 Then
             comment_write_row_limit = i1
         Else
@@ -783,7 +783,7 @@ Public Class Form1
     Private Sub TextBoxCmaxlength_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxCmaxlength.TextChanged
         Dim i1 As Integer
 
-        i1 = Val(TextBoxCmaxlength.Text.ToString())
+        i1 = Val(TextBoxCmaxlength.Text)
         If i1 > 0 Then
             maxcharlength = i1
         Else
@@ -794,13 +794,13 @@ Public Class Form1
 
     Private Sub TextBoxCspace_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxCspace.TextChanged
         ' Unlike the other numeric boxes, zero is accepted here.
-        between_space = Val(TextBoxCspace.Text.ToString())
+        between_space = Val(TextBoxCspace.Text)
     End Sub
 
     Private Sub TextBoxCvttsec_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxCvttsec.TextChanged
         Dim i1 As Integer
 
-        i1 = Val(TextBoxCvttsec.Text.ToString())
+        i1 = Val(TextBoxCvttsec.Text)
         If i1 > 0 Then
             vtt_interval = i1
         Else
@@ -812,7 +812,7 @@ Public Class Form1
     Private Sub TextBoxCm3u8idle_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxCm3u8idle.TextChanged
         Dim i1 As Integer
 
-        i1 = Val(TextBoxCm3u8idle.Text.ToString())
+        i1 = Val(TextBoxCm3u8idle.Text)
         If i1 > 0 Then
             stream_end_seconds = i1
         Else
@@ -823,7 +823,7 @@ Public Class Form1
 
 
     Private Sub ComboBoxSubON_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBoxSubON.SelectedIndexChanged
-        subtitle_on_at_start = Trim(ComboBoxSubON.Text.ToString())
+        subtitle_on_at_start = Trim(ComboBoxSubON.Text)
 
     End Sub
 
@@ -846,22 +846,22 @@ Public Class Form1
     End Sub
 
     Private Sub ComboBoxAlign_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBoxAlign.SelectedIndexChanged
-        vtt_align = Trim(ComboBoxAlign.Text.ToString())
+        vtt_align = Trim(ComboBoxAlign.Text)
 
     End Sub
 
     Private Sub ComboBoxPosition_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBoxPosition.SelectedIndexChanged
-        vtt_position = Trim(ComboBoxPosition.Text.ToString())
+        vtt_position = Trim(ComboBoxPosition.Text)
 
     End Sub
 
     Private Sub ComboBoxVttLang_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBoxVttLang.SelectedIndexChanged
-        vtt_lang = Trim(ComboBoxVttLang.Text.ToString())
+        vtt_lang = Trim(ComboBoxVttLang.Text)
 
     End Sub
 
     Private Sub ComboBoxM3u8Lang_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBoxM3u8Lang.SelectedIndexChanged
-        m3u8_language = Trim(ComboBoxM3u8Lang.Text.ToString())
+        m3u8_language = Trim(ComboBoxM3u8Lang.Text)
 
     End Sub
 End Class

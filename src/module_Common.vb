@@ -76,7 +76,7 @@ Module 共通変数
         Public Overrides Function Equals(ByVal obj As Object) As Boolean
             Dim s = CType(obj, String)                        '比較のため文字列に変換
             If s = "" Then Return False                       '空文字なら常にFalse
-            If xml = CType(s, String) Then                    'xmlの中の文字列が全部同じならTrue
+            If xml = s Then                                   'xmlの中の文字列が全部同じならTrue
                 Return True
             Else
                 Return False

@@ -95,13 +95,13 @@ Module 初期設定
                     ' Keys are case-sensitive. Only edcb_flag13_ng also accepts one upper-case
                     ' spelling.
                     Select Case sp1(0)
-                        Case "nicojk_path" : jklpath = sp1(1).ToString : i += 1
-                        Case "reservetxt_path" : reservetxt_path = sp1(1).ToString : i += 1
-                        Case "first_comment_on" : first_comment_on = Val(sp1(1).ToString) : i += 1
-                        Case "testmode" : testmode = Val(sp1(1).ToString) : i += 1
-                        Case "jkl_fullwrite" : jkl_fullwrite = Val(sp1(1).ToString) : i += 1
-                        Case "margin_seconds" : margin_seconds = Val(sp1(1).ToString) : i += 1
-                        Case "margin_seconds_end" : margin_seconds_end = Val(sp1(1).ToString) : i += 1
+                        Case "nicojk_path" : jklpath = sp1(1) : i += 1
+                        Case "reservetxt_path" : reservetxt_path = sp1(1) : i += 1
+                        Case "first_comment_on" : first_comment_on = Val(sp1(1)) : i += 1
+                        Case "testmode" : testmode = Val(sp1(1)) : i += 1
+                        Case "jkl_fullwrite" : jkl_fullwrite = Val(sp1(1)) : i += 1
+                        Case "margin_seconds" : margin_seconds = Val(sp1(1)) : i += 1
+                        Case "margin_seconds_end" : margin_seconds_end = Val(sp1(1)) : i += 1
                         Case "edcb_flag13_ng", "EDCB_flag13_NG"
                             ' Braces and parentheses are dropped, so "{4,5}", "(4,5)" and "4,5"
                             ' all give the list 4, 5.
@@ -116,9 +116,9 @@ Module 初期設定
                                 Next
                             End If
                             i += 1
-                        Case "past_comment" : past_comment = -Val(sp1(1).ToString) : i += 1
-                        Case "icon_blink" : icon_blink = Val(sp1(1).ToString) : i += 1
-                        Case "nicojk_url" : nicojk_url = sp1(1).ToString : i += 1
+                        Case "past_comment" : past_comment = -Val(sp1(1)) : i += 1
+                        Case "icon_blink" : icon_blink = Val(sp1(1)) : i += 1
+                        Case "nicojk_url" : nicojk_url = sp1(1) : i += 1
                     End Select
                 End If
             Next

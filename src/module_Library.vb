@@ -33,7 +33,7 @@ Module ライブラリ
         End If
         ' A jkid of 4 gives "jk4". A miss (-1) or a jkid of 0 returns "".
         If jkid > 0 Then
-            s = "jk" & CType(jkid, String)
+            s = "jk" & jkid
         End If
         Return s
     End Function
@@ -171,7 +171,7 @@ Module ライブラリ
             Else
                 ResResponseUri = ""
                 ResStatusCodeNumber = 0
-                ResStatusDescription = ex.Message.ToString
+                ResStatusDescription = ex.Message
             End If
         Finally
             If res IsNot Nothing Then res.Close()              '読み込みに失敗しても応答を閉じる

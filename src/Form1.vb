@@ -359,7 +359,7 @@ Public Class Form1
         Next
 
         alreadynum = 0
-        nc = 2147483647
+        nc = Integer.MaxValue
 
         flag1 = -1
         ' flag1 ends as the active slot with this sid and the earliest endt. It is used only to

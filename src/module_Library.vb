@@ -88,7 +88,7 @@ Module ライブラリ
     ''' endstr. It returns "" if either is missing, if endstr starts after endpos, or if the search
     ''' throws. "a&lt;b&gt;c" with "&lt;", "&gt;" and 0 gives "b".
     ''' </summary>
-    Function Instr_pickup(ByRef strdat As String, ByVal findstr As String, ByVal endstr As String, ByVal startpos As Integer, Optional ByVal endpos As Integer = 2147483647)
+    Function Instr_pickup(ByRef strdat As String, ByVal findstr As String, ByVal endstr As String, ByVal startpos As Integer, Optional ByVal endpos As Integer = Integer.MaxValue)
         '文字列strdatの中からstartposの位置からfindstrの文字列を見つけ、見つかったら、そこからendstrの文字列までを抽出します。
         Dim position, position2 As Integer
         Dim s As String = ""

@@ -6,8 +6,6 @@ Public Class Form1
 
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim i1 As Integer = 0
-
         ' Another process with the same name counts as a running copy, so this one closes. The
         ' rest of Load still runs after Close.
         If Diagnostics.Process.GetProcessesByName(Diagnostics.Process.GetCurrentProcess.ProcessName).Length > 1 Then
@@ -31,7 +29,6 @@ Public Class Form1
 
     Private Sub Form1_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         Dim i1 As Integer = 0
-        Dim s1 As String
 
         '(ED)初期. == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == = 
         logtext1 = version_str + vbCrLf
@@ -94,18 +91,12 @@ Public Class Form1
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Dim i1, i2 As Integer
-        Dim s1, s2 As String
+        Dim s2 As String
         Dim s_n1 As String = ""
-        Dim s_n2 As String = ""
-        Dim flag1 As Integer
         Dim s_toolchiptext As String = ""
-        Dim tick_number As Integer
         Dim current_time As Integer
 
         Dim jk_ch As String
-        Dim r1 As String
-        Dim replease_now As Integer
-        Dim start_time As Integer
 
         '(ST)タイマー. == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == = 
         If timer1now = 0 Then
@@ -254,7 +245,7 @@ Public Class Form1
     ''' current ns_e value.
     ''' </summary>
     Sub check_endt_long(ByVal uid As String, ByVal endt As Integer)
-        Dim i1, i2 As Integer
+        Dim i1 As Integer
 
         For i1 = 0 To ns_volume - 1
 
@@ -274,7 +265,7 @@ Public Class Form1
     ''' end was extended.
     ''' </summary>
     Function check_endt_long2(ByVal ri As Integer) As Integer
-        Dim i1, i2 As Integer
+        Dim i1 As Integer
         Dim flag1 As Integer
         Dim uid As String
         Dim endt As Integer
@@ -503,7 +494,6 @@ Public Class Form1
     End Sub
 
     Private Sub Form1_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
-        Dim i1 As Integer
         ' The form is hidden when minimized and comes back only through a double-click on the tray
         ' icon.
         If Me.WindowState = FormWindowState.Minimized Then

@@ -161,7 +161,6 @@ Module モジュール_VTT
                 Dim m3u8str2Changed As Integer = 0
                 Dim vttstrChanged As Integer = 0
                 Dim vttstr2Changed As Integer = 0
-                Dim lastupdate As Integer = 0
                 Dim now_utime As Integer = time2unix(Now) - 32400
                 Dim movietime_utime As Integer = time2unix(fileDate0) - 32400
 

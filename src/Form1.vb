@@ -433,16 +433,13 @@ Public Class Form1
     ''' plus ".txt". Both stay "" when nothing matches or the channel number is not positive.
     ''' </summary>
     Function check_jkl_file(ByVal jk_channel As String, ByVal startt As Integer, ByVal endt As Integer, ByVal sid As Integer) As Object
-        Dim jkl As String
         Dim s_jkl_result(2) As String
         Dim s_jkl_file() As String
         Dim jkl_line() As String
         s_jkl_result(0) = ""
         s_jkl_result(1) = ""
 
-        jkl = "jkl_on.txt"
-
-        s_jkl_file = file2line(jkl, "UTF-8")
+        s_jkl_file = file2line("jkl_on.txt", "UTF-8")
         Dim i1, jkchannel_num As Integer
         jkchannel_num = Val(jk_channel.Replace("jk", ""))
         If jkchannel_num > 0 Then
@@ -577,8 +574,7 @@ Public Class Form1
     Private Sub TextBoxServerIP_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxServerIP.TextChanged
         ' Only the port comes from the box; the host is always the loopback address. Example:
         ' 40003.
-        Dim s_url As String = "http://127.0.0.1:" & Trim(TextBoxServerIP.Text) & "/"
-        M_TVRV_URL = s_url
+        M_TVRV_URL = "http://127.0.0.1:" & Trim(TextBoxServerIP.Text) & "/"
 
     End Sub
     Sub F_window_set()

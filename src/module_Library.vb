@@ -70,17 +70,13 @@ Module ライブラリ
     Function time2unix(ByVal t As DateTime) As Integer
         ' Counts seconds from the 1970 base with t taken as is, with no time-zone conversion. One
         ' minute past the base gives 60.
-        Dim s As Integer = DateDiff("s", #1/1/1970#, t)           'unixタイムに変換
-        Return s
+        Return DateDiff("s", #1/1/1970#, t)                       'unixタイムに変換
     End Function
     Function unix2time(ByVal u As Integer) As DateTime
-        Dim t As DateTime
-        Dim sec As Integer = u                                    '加算する秒数
         ' Inverse of time2unix. The result has Kind Unspecified, and 60 gives one minute past the
         ' base.
         Dim tu As DateTime = New DateTime(1970, 1, 1, 0, 0, 0, 0) 'unix-time基準時刻を代入
-        t = tu.AddSeconds(sec)                                    'unix-time基準にu秒を加算
-        Return t
+        Return tu.AddSeconds(u)                                   'unix-time基準にu秒を加算
     End Function
     
     ''' <summary>
@@ -200,7 +196,6 @@ Module ライブラリ
     ''' becomes U+201D. "12:00?" gives "12：00？".
     ''' </summary>
     Function filenamefix(ByVal s As String) As String
-        Dim s1 As String = ""
         s = s.Replace("\", "￥")
         s = s.Replace("/", "／")
         s = s.Replace(":", "：")
@@ -210,8 +205,7 @@ Module ライブラリ
         s = s.Replace("<", "＜")
         s = s.Replace(">", "＞")
         s = s.Replace("|", "｜")
-        s1 = s
-        Return s1
+        Return s
 
     End Function
 

@@ -172,12 +172,10 @@ Module モジュール_VTT
                     If vtt(num).m3u8_modifydate = "1970/01/01 09:00:00" Or vtt(num).started = 0 Then
                         Dim js_str As String = WI_GET_LIVE_STREAM()
                         Dim js_line() As String = Split(js_str, vbCrLf)
-                        Dim m3 As String
                         Dim m4() As String
 
                         For n = 0 To js_line.Length - 1
-                            m3 = js_line(n)
-                            m4 = m3.Split(",")
+                            m4 = js_line(n).Split(",")
                             If m4.Length >= 11 Then
                                 If m4(1) = num Then
                                     vtt(num).sid = Val(Trim(m4(4)))
@@ -267,7 +265,6 @@ Module モジュール_VTT
                                     ' nowhere is therefore still removed by the purge below.
                                     last_utime = vtt(num).nico_comments(i).utime
                                     Dim flag As Integer = 0
-                                    Dim row_write_limit As Integer = comment_write_row_limit
                                     Dim row_write_count As Integer = 0
 
                                     If allow_double = 1 Then
@@ -309,12 +306,11 @@ Module モジュール_VTT
                                         For j = 0 To maxlines - 1
                                             ' A row is free only once its remaining time has
                                             ' reached 0.
-                                            If vtt(num).row_lines(j) <= 0 And row_write_count <= row_write_limit Then
+                                            If vtt(num).row_lines(j) <= 0 And row_write_count <= comment_write_row_limit Then
                                                 If TimeTest = 0 Then
                                                     vtt(num).row_text(j) = vtt(num).nico_comments(i).txt
                                                 Else
-                                                    Dim TTest As Date = unix2time(vtt(num).nico_comments(i).utime + 32400)
-                                                    vtt(num).row_text(j) = TTest.ToLongTimeString & "　" & vtt(num).nico_comments(i).txt
+                                                    vtt(num).row_text(j) = unix2time(vtt(num).nico_comments(i).utime + 32400).ToLongTimeString & "　" & vtt(num).nico_comments(i).txt
                                                 End If
                                                 vtt(num).row_lines(j) = howlongtime
                                                 flag = 1
@@ -441,12 +437,10 @@ Module モジュール_VTT
                         Dim js_str As String = WI_GET_LIVE_STREAM()
                         Dim js_line() As String = Split(js_str, vbCrLf)
                         Dim stream_ok As Integer = 0
-                        Dim m3 As String
                         Dim m4() As String
 
                         For n = 0 To js_line.Length - 1
-                            m3 = js_line(n)
-                            m4 = m3.Split(",")
+                            m4 = js_line(n).Split(",")
                             If m4.Length >= 11 Then
                                 If m4(1) = num Then
                                     stream_ok = 1

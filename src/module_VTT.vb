@@ -170,18 +170,18 @@ Module モジュール_VTT
                     ' Setup runs whenever started is 0, which the missing-playlist branch sets. It
                     ' resets segment numbering and the playback clock.
                     If vtt(num).m3u8_modifydate = "1970/01/01 09:00:00" Or vtt(num).started = 0 Then
-                        Dim js_str As String = WI_GET_LIVE_STREAM()
-                        Dim js_line() As String = Split(js_str, vbCrLf)
-                        Dim m4() As String
+                        Dim live_str As String = WI_GET_LIVE_STREAM()
+                        Dim live_line() As String = Split(live_str, vbCrLf)
+                        Dim live_field() As String
 
-                        For n = 0 To js_line.Length - 1
-                            m4 = js_line(n).Split(",")
-                            If m4.Length >= 11 Then
-                                If m4(1) = num Then
-                                    vtt(num).sid = Val(Trim(m4(4)))
-                                    vtt(num).jk = TSID2jk(vtt(num).sid, m4(9))
+                        For n = 0 To live_line.Length - 1
+                            live_field = live_line(n).Split(",")
+                            If live_field.Length >= 11 Then
+                                If live_field(1) = num Then
+                                    vtt(num).sid = Val(Trim(live_field(4)))
+                                    vtt(num).jk = TSID2jk(vtt(num).sid, live_field(9))
                                     vtt(num).jk_num = Val(vtt(num).jk.Replace("jk", ""))
-                                    vtt(num).uid = m4(4)
+                                    vtt(num).uid = live_field(4)
                                     Exit For
                                 End If
                             End If
@@ -197,15 +197,15 @@ Module モジュール_VTT
                         vtt(num).warning_message = ""
                         ' Cue times and segment boundaries are seconds counted from this moment.
                         vtt(num).movie_start_utime = now_utime
-                        Dim sgg As String = ""
+                        Dim language_str As String = ""
                         If m3u8_language <> "無指定" And m3u8_language <> "---" And m3u8_language.Length > 0 Then
-                            sgg = ",LANGUAGE=""" & m3u8_language & """"
+                            language_str = ",LANGUAGE=""" & m3u8_language & """"
                         End If
                         m3u8str2 = m3u8str2 & "#EXTM3U" & vbCrLf
                         ' The wrapper playlist mystream_s{num} references the original
                         ' mystream{num} plus the subtitle group. The URI is relative, so it must
                         ' match the vtt\{num}\ folder used below.
-                        m3u8str2 = m3u8str2 & "#EXT-X-MEDIA:TYPE=SUBTITLES,GROUP-ID=""subs"",NAME=""comment""" & sgg & ",DEFAULT=" & subtitle_on_at_start & ",FORCED=NO,URI=""vtt/" & num.ToString & "/subPlaylist" & num & ".m3u8""" & vbCrLf
+                        m3u8str2 = m3u8str2 & "#EXT-X-MEDIA:TYPE=SUBTITLES,GROUP-ID=""subs"",NAME=""comment""" & language_str & ",DEFAULT=" & subtitle_on_at_start & ",FORCED=NO,URI=""vtt/" & num.ToString & "/subPlaylist" & num & ".m3u8""" & vbCrLf
 
                         m3u8str2 = m3u8str2 & "#EXT-X-STREAM-INF:PROGRAM-ID=1,BANDWIDTH=150000,SUBTITLES=""subs""" & vbCrLf
                         m3u8str2 = m3u8str2 & "mystream" & num & ".m3u8" & vbCrLf
@@ -434,15 +434,15 @@ Module モジュール_VTT
                 Else
                     If vtt(num).firsttime = 1 Then
 
-                        Dim js_str As String = WI_GET_LIVE_STREAM()
-                        Dim js_line() As String = Split(js_str, vbCrLf)
+                        Dim live_str As String = WI_GET_LIVE_STREAM()
+                        Dim live_line() As String = Split(live_str, vbCrLf)
                         Dim stream_ok As Integer = 0
-                        Dim m4() As String
+                        Dim live_field() As String
 
-                        For n = 0 To js_line.Length - 1
-                            m4 = js_line(n).Split(",")
-                            If m4.Length >= 11 Then
-                                If m4(1) = num Then
+                        For n = 0 To live_line.Length - 1
+                            live_field = live_line(n).Split(",")
+                            If live_field.Length >= 11 Then
+                                If live_field(1) = num Then
                                     stream_ok = 1
                                     Exit For
                                 End If

@@ -94,15 +94,12 @@ Public Class Form1
         Dim s2 As String
         Dim s_n1 As String = ""
         Dim s_toolchiptext As String = ""
-        Dim current_time As Integer
 
         Dim jk_ch As String
 
         '(ST)タイマー. == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == == = 
         If timer1now = 0 Then
             timer1now = 1
-
-            current_time = time2unix(Now()) - 9 * 3600
 
             i1 = 0
             s2 = ""
